@@ -11,6 +11,7 @@ Imports RSFunctions2
 Imports RSDatasave2
 Public Class UserControl1
     Dim brush1 As Brush
+    Dim viewModel As New PendingViewModel
     Public Event ShowAll()
     Public Event Offered()
     Public Event Accepted()
@@ -26,11 +27,17 @@ Public Class UserControl1
     Public Event CompanySelected(ByVal company As String)
     Public Sub New()
         InitializeComponent()
+        viewModel.SetView(Me)
+        Me.DataContext = viewModel
         ' Grid2, the picker and its Company button start hidden. Grid2 appears only after a row
         ' click, and button7 only once ClearButtons runs.
         Me.Grid2.Visibility = Windows.Visibility.Hidden
         Me.comboBox1.Visibility = Windows.Visibility.Hidden
         Me.button7.Visibility = Windows.Visibility.Hidden
+    End Sub
+
+    Private Sub UserControl1_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        viewModel.CloseDown()
     End Sub
 
     Private Sub ShowAllButton_Click(sender As Object, e As RoutedEventArgs) Handles ShowAllButton.Click

@@ -36,4 +36,83 @@ Public Class PendingViewModelTests
 	Public Sub OpeningThePanelListsTheCompanies()
 		Assert.Equal({"Acme", "Bolt"}, NewViewModel().CompanyList)
 	End Sub
+
+	<Fact>
+	Public Sub EachStageListsItsEntries()
+		Dim viewModel = NewViewModel()
+		Dim lists = {"OnShowAll", "OnOffered", "OnAccepted", "OnRejected", "OnWithdrawn"}.Select(
+			Function(handler)
+				Raise(viewModel, handler)
+				Return Names(viewModel)
+			End Function).ToArray()
+		Assert.Equal({"Ann Bob Cy Di", "Ann", "Bob", "Cy", "Di"}, lists)
+	End Sub
+
+	<Fact>
+	Public Sub APeriodClearsTheListAndLeavesOutOlderEntries()
+		Dim viewModel = NewViewModel()
+		Raise(viewModel, "OnShowAll")
+		Raise(viewModel, "OnReportDays", 30)
+		Assert.Empty(viewModel.CandidatesList)
+		Raise(viewModel, "OnShowAll")
+		Assert.Equal("Ann Bob", Names(viewModel))
+		Raise(viewModel, "OnAccepted")
+		Assert.Equal("Bob", Names(viewModel))
+		Raise(viewModel, "OnReportDays", 7)
+		Raise(viewModel, "OnAccepted")
+		Assert.Empty(viewModel.CandidatesList)
+	End Sub
+
+	<Fact>
+	Public Sub ACompanyRerunsTheLastStageAndFiltersTheNextOnes()
+		Dim viewModel = NewViewModel()
+		Raise(viewModel, "OnShowAll")
+		Raise(viewModel, "OnCompanySelected", "Acme")
+		Assert.Equal("Ann Cy", Names(viewModel))
+		Raise(viewModel, "OnAccepted")
+		Assert.Empty(viewModel.CandidatesList)
+		Raise(viewModel, "OnCompanySelected", "Bolt")
+		Assert.Equal("Bob", Names(viewModel))
+	End Sub
+
+	<Fact>
+	Public Sub SelectingACandidateShowsItsFlagsUserAndInterviews()
+		Dim viewModel = NewViewModel()
+		Raise(viewModel, "OnShowAll")
+		viewModel.SelectedCandidate = viewModel.CandidatesList(0)
+		Assert.Equal({True, False, False, False}, {viewModel.Offered, viewModel.Accepted, viewModel.Rejected, viewModel.Withdrawn})
+		Assert.Equal("jo", viewModel.Username)
+		Assert.Equal({"2026-03-02 first", "2026-03-09 second"}, viewModel.Interviews.Select(Function(i) i.ToString()))
+	End Sub
+
+	<Fact>
+	Public Sub AChangedStatusIsSavedAndSetOnTheListedCandidate()
+		Dim viewModel = NewViewModel()
+		Raise(viewModel, "OnShowAll")
+		Dim bob = viewModel.CandidatesList(1)
+		viewModel.SelectedCandidate = bob
+		Raise(viewModel, "OnOfferedCheck", True)
+		Raise(viewModel, "OnAcceptedCheck", False)
+		Raise(viewModel, "OnWithdrawnCheck", True)
+		Assert.Equal({True, False, False, True}, {bob.offered, bob.accepted, bob.rejected, bob.withdrawn})
+		Dim reopened As New PendingViewModel
+		Raise(reopened, "OnOffered")
+		Assert.Equal("Ann Bob", Names(reopened))
+		Raise(reopened, "OnAccepted")
+		Assert.Empty(reopened.CandidatesList)
+	End Sub
+
+	<Fact>
+	Public Sub TheHostOpensTheContactAndTheVacancyButNoEmptyVacancy()
+		Dim viewModel = NewViewModel()
+		Dim written As New StringWriter
+		Console.SetOut(written)
+		Raise(viewModel, "OnShowAll")
+		viewModel.SelectedCandidate = viewModel.CandidatesList(0)
+		Raise(viewModel, "OnShowCandidate")
+		Raise(viewModel, "OnShowVacancy")
+		viewModel.SelectedCandidate = viewModel.CandidatesList(1)
+		Raise(viewModel, "OnShowVacancy")
+		Assert.Equal("ShowContact C1 Ann mode 2|ShowVacancy V1 Acme|", written.ToString().Replace(Environment.NewLine, "|"))
+	End Sub
 End Class

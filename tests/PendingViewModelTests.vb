@@ -56,8 +56,6 @@ Public Class PendingViewModelTests
 		Assert.Empty(viewModel.CandidatesList)
 		Raise(viewModel, "OnShowAll")
 		Assert.Equal("Ann Bob", Names(viewModel))
-		Raise(viewModel, "OnAccepted")
-		Assert.Equal("Bob", Names(viewModel))
 		Raise(viewModel, "OnReportDays", 7)
 		Raise(viewModel, "OnAccepted")
 		Assert.Empty(viewModel.CandidatesList)

@@ -10,7 +10,6 @@ Imports System.Windows.Media
 Imports RSFunctions2
 Imports RSDatasave2
 Public Class UserControl1
-    Dim brush1 As Brush
     Dim viewModel As New PendingViewModel
     Public Event ShowAll()
     Public Event Offered()

@@ -1,4 +1,4 @@
-' One test a job of the panel, through PendingViewModel as UserControl1 joins it. WPF does not run
+' Tests of what the panel does, through PendingViewModel as UserControl1 joins it. WPF does not run
 ' here, so a view event is stood for by calling the private handler SetView would have attached.
 ' Model's connection setting is shared, so these tests stay in one class, which xunit runs in turn.
 Public Class PendingViewModelTests
